@@ -311,7 +311,7 @@ Public Class frmMain
     Private Sub txtFilePDF_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles txtFilePDF.DragDrop
 
         Dim strsFilePDF() As String
-        Dim atts As System.IO.FileAttributes = File.GetAttributes("C:\")
+        Dim atts As System.IO.FileAttributes = FileAttributes.Directory
         Dim strMsg As String = "Folders cannot be added."
         Dim intErr As Integer = 0
 
