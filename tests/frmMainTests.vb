@@ -175,11 +175,19 @@ Public Class frmMainTests
         Dim objForm As frmMain = StartForm()
         objForm.txtFilePDF.Text = mstrPdf
         ' Stop is clicked as soon as it shows; the click is taken when the run next processes messages.
-        AddHandler objForm.cmdStop.VisibleChanged, Sub() If objForm.cmdStop.Visible Then objForm.BeginInvoke(New Action(AddressOf objForm.cmdStop.PerformClick))
+        Dim bolEnabledInRun() As Boolean = Nothing
+        AddHandler objForm.cmdStop.VisibleChanged,
+            Sub()
+                If Not objForm.cmdStop.Visible Then Exit Sub
+                bolEnabledInRun = {objForm.cmdStart.Enabled, objForm.cmdClose.Enabled, objForm.txtFilePDF.Enabled}
+                objForm.BeginInvoke(New Action(AddressOf objForm.cmdStop.PerformClick))
+            End Sub
 
         Assert.Equal({"Open Text File"}, Answer(DialogResult.No, Sub() objForm.cmdStart.PerformClick()))
 
         Dim strText As String = OutputText()
+        ' During the run the buttons are off and the path box still takes a drop.
+        Assert.Equal({False, False, True}, bolEnabledInRun)
         Assert.Contains("<Stopped>", strText)
         Assert.DoesNotContain("Page:2", strText)
         Assert.False(Directory.Exists(Path.Combine(Path.GetTempPath(), "PdftoTiff")))
