@@ -55,7 +55,7 @@ Namespace Windows.Data.Pdf
             Using objReader = DocLib.Instance.GetDocReader(bytPdf, New PageDimensions(1.0))
                 Using objPage = objReader.GetPageReader(intIndex)
                     mintPointWidth = objPage.GetPageWidth()
-                    Size = New SizeF(objPage.GetPageWidth() * 96.0F / 72.0F, objPage.GetPageHeight() * 96.0F / 72.0F)
+                    Size = New SizeF(mintPointWidth * 96.0F / 72.0F, objPage.GetPageHeight() * 96.0F / 72.0F)
                 End Using
             End Using
         End Sub
