@@ -130,6 +130,7 @@ Public Class frmMain
             Dim strMsg As String = ""
             Dim lstFileTiff As New List(Of String)
             Dim objImage As Image = Nothing
+            Dim objEngine As TesseractEngine = Nothing
             Dim Idx As Integer = 0
             Dim strText As String = ""
             Dim strLine As String = "----#----1----#----2----#----3----#----4----#----5----#----6----#----7----#----8----#----9----#----0"
@@ -244,7 +245,7 @@ Public Class frmMain
 
                 ' The jpn language data is looked up under the application path; a missing file
                 ' throws into the Catch below.
-                Dim objEngine As New TesseractEngine(basFile.pGetAppPath, "jpn")
+                objEngine = New TesseractEngine(basFile.pGetAppPath, "jpn")
 
                 objProgressBar.Value = objProgressBar.Maximum
 
@@ -291,6 +292,12 @@ Public Class frmMain
                     MessageBox.Show(Me, strMsg, "confirmation", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
             End Try
+
+            ' The engine, the page image and the PDF stream are released after an error too, and the
+            ' image before the folder is deleted.
+            If objEngine IsNot Nothing Then objEngine.Dispose()
+            If objImage IsNot Nothing Then objImage.Dispose()
+            If objFileStream IsNot Nothing Then objFileStream.Close()
 
             ' This runs on success and after an error, so no temp TIFFs are left either way.
             basFile.pFolderDelete(strTempFolder)
@@ -504,48 +511,49 @@ Public Class frmMain
         lblMessage.Text = "Save File OCR Text..."
         Try
 
-            Dim objSw As New System.IO.StreamWriter(strFile, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            Using objSw As New System.IO.StreamWriter(strFile, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
-            objSw.WriteLine("------------------------------------------------------")
-            objSw.WriteLine("# PDF FILE      : " & strFilePDF)
-            objSw.WriteLine("# START TIME    : " & datSt.ToString("yyyy/MM/dd HH:mm:ss"))
-            objSw.WriteLine("# END   TIME    : " & stDateNow.ToString("yyyy/MM/dd HH:mm:ss"))
-            ' DateDiff counts minute boundaries crossed, so 10:59:50 to 11:00:10 gives 1.
-            objSw.WriteLine("#               : " & DateDiff(DateInterval.Minute, datSt, stDateNow))
-            objSw.WriteLine("------------------------------------------------------")
+                objSw.WriteLine("------------------------------------------------------")
+                objSw.WriteLine("# PDF FILE      : " & strFilePDF)
+                objSw.WriteLine("# START TIME    : " & datSt.ToString("yyyy/MM/dd HH:mm:ss"))
+                objSw.WriteLine("# END   TIME    : " & stDateNow.ToString("yyyy/MM/dd HH:mm:ss"))
+                ' DateDiff counts minute boundaries crossed, so 10:59:50 to 11:00:10 gives 1.
+                objSw.WriteLine("#               : " & DateDiff(DateInterval.Minute, datSt, stDateNow))
+                objSw.WriteLine("------------------------------------------------------")
 
-            If mbolStop = False Then
+                If mbolStop = False Then
 
-            Else
-                objSw.WriteLine("")
-                objSw.WriteLine("<Stopped>")
-            End If
-
-            objSw.WriteLine("")
-
-            For Idx = 0 To strLines.Length - 1
-                ' Trim also removes the carriage return left by splitting on line feed only.
-                strAft = strLines(Idx).Trim()
-                ' Only half-width spaces are removed; full-width spaces stay.
-                strAft = strAft.Replace(" ", "")
-                ' Consecutive identical lines are written once, so a run of blank lines becomes a
-                ' single blank line.
-                If strAft = strBef Then
                 Else
-                    objSw.WriteLine(strAft)
+                    objSw.WriteLine("")
+                    objSw.WriteLine("<Stopped>")
                 End If
-                strBef = strAft
-            Next
 
-            If mbolStop = False Then
-
-            Else
                 objSw.WriteLine("")
-                objSw.WriteLine("<Stopped>")
-            End If
+
+                For Idx = 0 To strLines.Length - 1
+                    ' Trim also removes the carriage return left by splitting on line feed only.
+                    strAft = strLines(Idx).Trim()
+                    ' Only half-width spaces are removed; full-width spaces stay.
+                    strAft = strAft.Replace(" ", "")
+                    ' Consecutive identical lines are written once, so a run of blank lines becomes a
+                    ' single blank line.
+                    If strAft = strBef Then
+                    Else
+                        objSw.WriteLine(strAft)
+                    End If
+                    strBef = strAft
+                Next
+
+                If mbolStop = False Then
+
+                Else
+                    objSw.WriteLine("")
+                    objSw.WriteLine("<Stopped>")
+                End If
 
 
-            objSw.Close()
+                objSw.Close()
+            End Using
 
             lblMessage.Visible = False
 

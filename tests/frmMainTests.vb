@@ -1,6 +1,8 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports System.Threading
 Imports Xunit
 
@@ -82,6 +84,26 @@ Public Class frmMainTests
         Return File.ReadAllText(strFiles(0), Encoding.GetEncoding("Shift-JIS"))
     End Function
 
+    <DllImport("libc")> Private Shared Function fopen(strPath As String, strMode As String) As IntPtr
+    End Function
+    <DllImport("libc")> Private Shared Function fclose(ptrFile As IntPtr) As Integer
+    End Function
+    <DllImport("libc")> Private Shared Function malloc_info(intOptions As Integer, ptrFile As IntPtr) As Integer
+    End Function
+
+    ''' <summary> The bytes of native memory in use from malloc, over all of glibc's arenas. </summary>
+    Private Shared Function NativeBytesInUse() As Long
+        Dim strFile As String = Path.GetTempFileName()
+        Dim ptrFile As IntPtr = fopen(strFile, "w")
+        malloc_info(0, ptrFile)
+        fclose(ptrFile)
+        ' The totals follow the last arena: what is taken from the system, less what is free, plus mmap.
+        Dim strTotals As String = File.ReadAllText(strFile).Split({"</heap>"}, StringSplitOptions.None).Last
+        File.Delete(strFile)
+        Dim Size = Function(strType As String) CLng(Regex.Match(strTotals, "type=""" & strType & """[^>]* size=""(\d+)""").Groups(1).Value)
+        Return Size("current") - Size("fast") - Size("rest") + Size("mmap")
+    End Function
+
     Private Sub CloseForm(strPdf As String, intLeft As Integer, intTop As Integer)
         Dim objForm As frmMain = StartForm()
         objForm.txtFilePDF.Text = strPdf
@@ -135,8 +157,14 @@ Public Class frmMainTests
     <Fact>
     Public Sub J3_ConvertWritesOcrTextAndOpensIt()
         Dim objForm As frmMain = StartForm()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Dim lngNative As Long = NativeBytesInUse()
 
         Assert.Equal({"Start Convert PDF To Text ?", "Open Text File"}, Answer(DialogResult.Yes, Sub() Drop(mstrPdf)))
+
+        ' The OCR engine holds some 30 MB of native memory for jpn; the run releases it when it ends.
+        Assert.InRange(NativeBytesInUse() - lngNative, Long.MinValue, 16L * 1024 * 1024)
 
         Dim strText As String = OutputText()
         Assert.Contains("# PDF FILE      : " & mstrPdf, strText)
