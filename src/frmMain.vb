@@ -1,9 +1,6 @@
 Imports System.Drawing.Imaging
 Imports System.IO
 Imports System.Runtime.InteropServices.WindowsRuntime
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement.ProgressBar
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement.ToolBar
 Imports Tesseract
 Imports Windows.Data.Pdf
 Imports Windows.Storage.Streams
