@@ -120,7 +120,7 @@ Public Class frmMain
             Dim strFileHead As String = "tempPdftoTiff_"
             Dim intPage As Integer = 0
             Dim objFileStream As FileStream = Nothing
-            Dim objRandomStream As Object = Nothing
+            Dim objRandomStream As IRandomAccessStream = Nothing
             Dim objBitmap As Bitmap = Nothing
             Dim strFilePDF As String = txtFilePDF.Text.Trim
             Dim strNameBase As String = basFile.pGetFilePathName2FileNameNet(strFilePDF)
@@ -258,15 +258,15 @@ Public Class frmMain
                     ' deleted further down.
                     objImage = Image.FromFile(lstFileTiff(Idx))
 
-                    Dim objOcrPage As Object = objEngine.Process(CType(objImage, Bitmap))
+                    Dim objOcrPage As Page = objEngine.Process(CType(objImage, Bitmap))
 
                     ' Page numbers are one-based, and each page is preceded by a 100-column ruler
                     ' line.
-                    strText &= "Page : " & (Idx + 1).ToString & vbCrLf & strLine & vbCrLf & objOcrPage.gettext
+                    strText &= "Page : " & (Idx + 1).ToString & vbCrLf & strLine & vbCrLf & objOcrPage.GetText()
 
                     basComm.pDoevents()
 
-                    objOcrPage.dispose
+                    objOcrPage.Dispose()
                     objImage.Dispose()
 
                 Next
