@@ -123,7 +123,6 @@ Public Class frmMain
             Dim objRandomStream As IRandomAccessStream = Nothing
             Dim objBitmap As Bitmap = Nothing
             Dim strFilePDF As String = txtFilePDF.Text.Trim
-            Dim strNameBase As String = basFile.pGetFilePathName2FileNameNet(strFilePDF)
             Dim strMsg As String = ""
             Dim lstFileTiff As New List(Of String)
             Dim objImage As Image = Nothing
