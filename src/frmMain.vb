@@ -316,7 +316,7 @@ Public Class frmMain
         Dim strsFilePDF() As String
         Dim atts As System.IO.FileAttributes = FileAttributes.Directory
         Dim strMsg As String = "Folders cannot be added."
-        Dim intErr As Integer = 0
+        Dim intAccepted As Integer = 0
 
         Dim strExtnd As String = ""
 
@@ -340,14 +340,14 @@ Public Class frmMain
                 Else
                     ' Here 1 means the file was accepted; 0 means one of the messages above is
                     ' shown.
-                    intErr = 1
+                    intAccepted = 1
                     txtFilePDF.Text = strsFilePDF(0)
                 End If
             End If
 
         End If
 
-        If intErr = 0 Then
+        If intAccepted = 0 Then
             MessageBox.Show(Me, strMsg, "confirmation", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
 
