@@ -114,7 +114,7 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub J1_StartShowsVersionTitleAndRestoresLastClose()
+    Public Sub StartShowsVersionTitleAndRestoresLastClose()
         CloseForm(mstrPdf, 123, 77)
 
         Dim objForm As frmMain = StartForm()
@@ -126,7 +126,7 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub J7_CloseSavesPathAndPosition()
+    Public Sub CloseSavesPathAndPosition()
         CloseForm(mstrPdf, 140, 90)
 
         Dim strSetting As String = Path.Combine(mstrExe, "setting")
@@ -137,7 +137,7 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub J2_DropTakesOnePdfAndRefusesTheRest()
+    Public Sub DropTakesOnePdfAndRefusesTheRest()
         Dim strUpper As String = Path.Combine(Path.GetTempPath(), "ralvoLinDrop.PDF")
         Dim strText As String = Path.Combine(Path.GetTempPath(), "ralvoLinDrop.txt")
         File.Copy(mstrPdf, strUpper, True)
@@ -155,7 +155,7 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub J3_ConvertWritesOcrTextAndOpensIt()
+    Public Sub ConvertWritesOcrTextAndOpensIt()
         Dim objForm As frmMain = StartForm()
         GC.Collect()
         GC.WaitForPendingFinalizers()
@@ -180,7 +180,7 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub J3_StartDoesNothingWhenEmptyAndReportsANonPdf()
+    Public Sub StartDoesNothingWhenEmptyAndReportsANonPdf()
         Dim strFake As String = Path.Combine(Path.GetTempPath(), "ralvoLinNotPdf.pdf")
         File.WriteAllText(strFake, "this is no PDF")
         Dim objForm As frmMain = StartForm()
@@ -199,7 +199,7 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub J4_StopEndsTheRunBetweenPages()
+    Public Sub StopEndsTheRunBetweenPages()
         Dim objForm As frmMain = StartForm()
         objForm.txtFilePDF.Text = mstrPdf
         ' Stop is clicked as soon as it shows; the click is taken when the run next processes messages.
@@ -225,7 +225,7 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub J5_OpenPdfFolderOpensTheFolderOfThePathOnly()
+    Public Sub OpenPdfFolderOpensTheFolderOfThePathOnly()
         Dim objForm As frmMain = StartForm()
         objForm.cmdOpenFolder.PerformClick()
 
@@ -236,7 +236,7 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub J6_OpenConvertFolderCreatesAndOpensIt()
+    Public Sub OpenConvertFolderCreatesAndOpensIt()
         Dim objForm As frmMain = StartForm()
         objForm.cmdFolderConvert.PerformClick()
 
